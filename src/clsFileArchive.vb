@@ -16,8 +16,11 @@ Public Class clsFileArchive
 
             Dim c1z = New C1ZipFile(strZipFilePath)
 
-            c1z.Entries.AddFolder(strSrcPath)
-            c1z.Close()
+            Try
+                c1z.Entries.AddFolder(strSrcPath)
+            Finally
+                c1z.Close()
+            End Try
             c1z = Nothing
 
         Catch ex As ZipFileException
@@ -38,8 +41,11 @@ Public Class clsFileArchive
 
             Dim c1z = New C1ZipFile(strZipFilePath)
 
-            c1z.Entries.ExtractFolder(strDistPath)
-            c1z.Close()
+            Try
+                c1z.Entries.ExtractFolder(strDistPath)
+            Finally
+                c1z.Close()
+            End Try
             c1z = Nothing
 
         Catch ex As ZipFileException

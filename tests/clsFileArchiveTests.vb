@@ -39,10 +39,17 @@ Public Class clsFileArchiveTests
     <Fact>
     Public Sub Failures_ReturnTheMessageInsteadOfThrowing()
         Dim archive As New clsFileArchive()
-        Assert.NotEqual("", archive.CompressZip(Path.Combine(_dir, "x.zip"), Path.Combine(_dir, "missing")))
+        ' Each failure also releases the zip, else opening it again fails.
+        Dim zip = Path.Combine(_dir, "x.zip")
+        Assert.NotEqual("", archive.CompressZip(zip, Path.Combine(_dir, "missing")))
+        ZipFile.OpenRead(zip).Dispose()
         Dim notZip = Path.Combine(_dir, "not.zip")
         File.WriteAllText(notZip, "plain text")
         Assert.NotEqual("", archive.ExtractZip(notZip, Path.Combine(_dir, "dest")))
+        Dim goodZip = Path.Combine(_dir, "good.zip")
+        ZipFile.CreateFromDirectory(MakeFolder(), goodZip)
+        Assert.NotEqual("", archive.ExtractZip(goodZip, notZip)) ' the destination is a file
+        ZipFile.OpenRead(goodZip).Dispose()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
